@@ -83,7 +83,7 @@ Public Class Form1
         ' A gamma of 1.0 gives a linear ramp, which resets the card's table.
         Dim G1Ramp As New Ramp
         SetGamma(1.0F, G1Ramp)
-        SetGamma2(CurrentScreenID, G1Ramp)
+        SetDisplayGamma(CurrentScreenID, G1Ramp)
 
     End Sub
 
@@ -95,7 +95,7 @@ Public Class Form1
             Exit Sub
         End If
 
-        SetGamma2(CurrentScreenID, CurrentProfileRamp)
+        SetDisplayGamma(CurrentScreenID, CurrentProfileRamp)
 
     End Sub
 
@@ -143,7 +143,7 @@ Public Class Form1
     ''' On failure the ramps, text and button state stay as they were. On success the status is
     ''' rebuilt for the selected screen.
     ''' </summary>
-    Private Sub SetGamma2(DisplayID As Integer, GammaRamp As Ramp)
+    Private Sub SetDisplayGamma(DisplayID As Integer, GammaRamp As Ramp)
 
         If Not SetDisplayGammaRamp(DisplayID, GammaRamp) Then
             MsgBox($"Failed to set gamma table for display {DisplayID}")
