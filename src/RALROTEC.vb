@@ -4,7 +4,7 @@
 Public Class RALROTEC
 
     ''' <summary>
-    ''' User defined data type hieroglyphic.
+    ''' User defined data type for a color profile handle.
     ''' </summary>
     Public Structure hProfile
         ''' <summary>
@@ -270,7 +270,7 @@ Public Class RALROTEC
     End Sub
 
 
-    '''<summary>Set the ramp (Gamma table), true/false are returned for success/failure, so don't know which end of the circuit failed. <br></br>Set the ramp (Gamma table), true/false are returned for success/failure, so don't know which end of the circuit failed.Set the ramp (Gamma table), true/false are returned for success/failure, so don't know which end of the circuit failed. </summary>
+    '''<summary>Set the ramp (Gamma table), true/false are returned for success/failure, so don't know which end of the circuit failed.</summary>
     Public Shared Function SetDeviceGammaRamp(ByVal TheControl As Control, ByRef TheRamp As Ramp) As Boolean
         If TheControl Is Nothing Then Return False
         Dim G As Graphics = TheControl.CreateGraphics
@@ -308,7 +308,7 @@ Public Class RALROTEC
         ' DisplayID 2 gives "\\.\DISPLAY2", and IDs below 1 return IntPtr.Zero. The caller owns
         ' the returned DC and releases it with DeleteDC.
         Return CreateDCA("DISPLAY", _
-            String.Format(String.Format("{0}{1}", "\\.\DISPLAY", DisplayID)), Nothing, Nothing)
+            String.Format("{0}{1}", "\\.\DISPLAY", DisplayID), Nothing, Nothing)
     End Function
 
     Public Shared Function CreateDisplayDC(ByVal DeviceName As String) As IntPtr
@@ -521,7 +521,7 @@ Public Class RALROTEC
         Public Shared Function EndSwap16U(ByVal Value As Int16) As UInt16
             Dim I As Integer
             I = EndSwap16(Value)
-            If I < -0 Then I += 65536
+            If I < 0 Then I += 65536
             Return I
         End Function
 
@@ -540,7 +540,7 @@ Public Class RALROTEC
                 Lc = Entries - 1
                 ' Offset counts entries, not bytes, so it is doubled for 2-byte entries. With 256
                 ' entries the green table starts at entry 256, which is byte 512.
-                J = 0 + Offset + Offset
+                J = Offset + Offset
                 For I = 0 To Lc
                     Target(I) = Get16(J)
                     J += 2
