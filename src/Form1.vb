@@ -115,7 +115,7 @@ Public Class Form1
 
         DispString.Append($"Screen: {DisplayID}{NewLine}")
         DispString.Append($"Bounds: {MyScreens(ScreenIX).Bounds.ToString()}{NewLine}")
-        DispString.Append($"Device name: {MyScreens(ScreenIX).DeviceName.ToString()}{NewLine}{NewLine}")
+        DispString.Append($"Device name: {MyScreens(ScreenIX).DeviceName}{NewLine}{NewLine}")
 
         DispString.Append($"Default profile: {GetProfileName(DisplayID, True)}{NewLine}") ' Default profile 
 
