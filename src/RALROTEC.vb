@@ -154,8 +154,8 @@ Public Class RALROTEC
 
     Public Shared Function ListICMProfiles(ByVal hDC As IntPtr) As List(Of String)
         If hDC.Equals(IntPtr.Zero) Then Return New List(Of String)
-        Dim G As New GIPP      'Wrapper for delegate callback.
-        ListICMProfiles = G.GIP(hDC)
+        Dim G As New ProfileNameCollector      'Wrapper for delegate callback.
+        ListICMProfiles = G.Collect(hDC)
     End Function
 
     ''' <summary>
@@ -163,9 +163,9 @@ Public Class RALROTEC
     ''' Each ListICMProfiles call creates its own instance, so results are never shared between
     ''' calls.
     ''' </summary>
-    Private Class GIPP
+    Private Class ProfileNameCollector
         Private AL As New List(Of String)
-        Public Function GIP(ByVal hDC As IntPtr) As List(Of String)
+        Public Function Collect(ByVal hDC As IntPtr) As List(Of String)
             AL.Clear()
             ' The native call is synchronous, so the delegate only has to live for its duration.
             ' Each installed profile name triggers one callback.
