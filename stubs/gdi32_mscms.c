@@ -170,21 +170,6 @@ int CloseColorProfile(HPROFILE p)
     return p.h && cmsCloseProfile(p.h);
 }
 
-int GetCountColorProfileElements(HPROFILE p, int *count)
-{
-    if (!p.h) return 0;
-    *count = cmsGetTagCount(p.h);
-    return 1;
-}
-
-/* index is 1-based. */
-int GetColorProfileElementTag(HPROFILE p, int index, unsigned int *tag)
-{
-    if (!p.h || index < 1 || index > cmsGetTagCount(p.h)) return 0;
-    *tag = cmsGetTagSignature(p.h, index - 1);
-    return 1;
-}
-
 /* Copies the element's raw bytes from offset, at most *pcb of them, and sets *pcb to the count. */
 int GetColorProfileElement(HPROFILE p, unsigned int tag, unsigned int offset, unsigned int *pcb, void *buffer, int *reference)
 {
